@@ -95,9 +95,9 @@ Partial Public Class win_FinishedTagging
     Public Sub InitializeComponent()
         grid_RegisterSuccess = New Grid()
         tb_TagCount = New TextBlock()
-        btn_SaveAndClose = New System.Windows.Controls.Button()
-        btn_ReturnToEvrinix = New System.Windows.Controls.Button()
-        btn_ContinueTagging = New System.Windows.Controls.Button()
+        btn_SaveAndClose = New System.Windows.Controls.Button() With {.Content = "Save and Close"}
+        btn_ReturnToEvrinix = New System.Windows.Controls.Button() With {.Content = "Return to Evrinix"}
+        btn_ContinueTagging = New System.Windows.Controls.Button() With {.Content = "Continue Tagging"}
 
         For rowIndex As Integer = 0 To 3
             grid_RegisterSuccess.RowDefinitions.Add(New RowDefinition())
@@ -134,5 +134,6 @@ Partial Public Class win_FinishedTagging
         Me.Close()
     End Sub
 
+    Private _TargetFile As Opened_File
     Private _wbEvrinix As Excel.Workbook
 End Class

@@ -50,6 +50,13 @@ Public Class rbn_Main
 
     Private Sub btn_HelpInfo_Click(sender As Object, e As RibbonControlEventArgs) Handles btn_HelpInfo.Click
 
+        MsgBox("1. Open the Tag Management Pane." & vbCrLf &
+               "2. Select the text to tag in the document." & vbCrLf &
+               "3. Give a Tag ID of two or more characters and click Tag Content." & vbCrLf &
+               "4. Tag Repeating Section around one or more tags whose content repeats; Tag Formatting Section tags the selection even inside another tag." & vbCrLf &
+               "5. When done, click Save and Close, then define Actions in Evrinix.",
+               MsgBoxStyle.Information, "Help Info on Tagging")
+
     End Sub
 
     Private Sub btn_ConvertOldTags_Click(sender As Object, e As RibbonControlEventArgs) Handles btn_ConvertOldTags.Click
@@ -111,12 +118,12 @@ Public Class rbn_Main
     End Sub
 
     ''' <summary>
-    ''' The "Evrinix" tag written here is what the checks above use to recognise converted
-    ''' controls.
+    ''' The control keeps its title as its Tag ID; the "Evrinix" tag that TagCC writes is what the
+    ''' checks above use to recognise converted controls.
     ''' </summary>
     Private Sub UpgradeCCtoTag(CC As ContentControl, App As Microsoft.Office.Interop.Word.Application)
 
-        TagCC("Evrinix", CC, App)
+        TagCC(CC.Title, CC, App)
 
     End Sub
 

@@ -2,8 +2,8 @@ Imports System.Collections.ObjectModel
 Imports System.Windows
 Imports System.Windows.Controls
 Imports System.Windows.Data
-Imports Docmo_Core
-Imports Docmo_Core.Public_Methods
+Imports Evrinix_Core
+Imports DralaLor.Public_Methods
 Imports Microsoft.Office.Interop
 
 Partial Public Class uc_TagContent
@@ -37,7 +37,7 @@ Partial Public Class uc_TagContent
         If e.WidthChanged Then RaiseEvent PropertyChanged(Me, New System.ComponentModel.PropertyChangedEventArgs("uc_ActualWidthDoubled"))
     End Sub
 
-    Public Property lstActions As New ObservableCollection(Of Docmo_Core.Action)
+    Public Property lstActions As New ObservableCollection(Of Evrinix_Core.Action)
     ''' <summary>
     ''' The list boxes bind to these views, so items must be added to and removed from the lst
     ''' collections.
@@ -145,9 +145,9 @@ Partial Public Class uc_TagContent
         ' list is rebuilt.
         CheckCompatibility()
         lstTags.Clear()
-        ' The list holds only top-level, non-repeating Docmo controls. Tags nested inside another
+        ' The list holds only top-level, non-repeating Evrinix controls. Tags nested inside another
         ' control, such as a repeating section, are left out.
-        For Each CC In App.ActiveDocument.SelectContentControlsByTag("Docmo").OfType(Of Word.ContentControl).Where(Function(X) X.Type <> Word.WdContentControlType.wdContentControlRepeatingSection And X.ParentContentControl Is Nothing).ToList
+        For Each CC In App.ActiveDocument.SelectContentControlsByTag("Evrinix").OfType(Of Word.ContentControl).Where(Function(X) X.Type <> Word.WdContentControlType.wdContentControlRepeatingSection And X.ParentContentControl Is Nothing).ToList
             ' Controls with neither a title nor a tag are not listed.
             If CC.Title Is Nothing AndAlso CC.Tag Is Nothing Then Continue For
             lstTags.Add(CC)
@@ -156,12 +156,34 @@ Partial Public Class uc_TagContent
         ' The guide appears once at least one tag exists and is removed when none remain.
         If lstTags.Count >= 1 Then
             _WPF_Methods.DynamicGuide_Load(Me,
-                              "Done Tagging?", "Time to define Actions.  Return to Docmo and click Actions inside the Docmo Ribbon.", "Tags Detected: " & lstTags.Count, "/Docmo-Core;component/Resources/Ribbon Config - Actions.png",
+                              "Done Tagging?", "Time to define Actions.  Return to Evrinix and click Actions inside the Evrinix Ribbon.", "Tags Detected: " & lstTags.Count, "/Evrinix-Core;component/Resources/Ribbon Config - Actions.png",
                               Nothing, New uc_DynamicGuide.DynamicButton("Save and Close", AddressOf SaveAndClose),
-                              New uc_DynamicGuide.DynamicButton("Open Actions Dialog (Excel)", AddressOf ReturnToDocmo), Nothing, Nothing)
+                              New uc_DynamicGuide.DynamicButton("Open Actions Dialog (Excel)", AddressOf ReturnToEvrinix), Nothing, Nothing)
         Else
             _WPF_Methods.DynamicGuide_Unload(Me)
         End If
+
+    End Sub
+    Private Sub CurateRegisteredActions()
+
+        ' The actions registered in the Evrinix workbook: one title a row in column A of its
+        ' worksheet "Actions". Word opened on its own has no workbook, so none are listed.
+        lstActions.Clear()
+        Dim wbEvrinix As Excel.Workbook = Globals.ThisAddIn.wbEvrinix
+        If wbEvrinix Is Nothing Then Exit Sub
+        Dim wsActions = wbEvrinix.Worksheets("Actions")
+        Dim Row As Integer = 1
+        Do Until String.IsNullOrEmpty(wsActions.Cells(Row, 1).Value)
+            lstActions.Add(New Evrinix_Core.Action(wsActions.Cells(Row, 1).Value))
+            Row += 1
+        Loop
+
+    End Sub
+    Private Sub lbTags_MouseDoubleClick(sender As Object, e As Input.MouseButtonEventArgs)
+
+        ' Selects the double-clicked tag in the document.
+        If lbTags.SelectedItem Is Nothing Then Exit Sub
+        CType(lbTags.SelectedItem, Word.ContentControl).Range.Select()
 
     End Sub
     Private Sub DocumentSelectionChanged(sender As Object, e As Microsoft.Office.Tools.Word.SelectionEventArgs)
@@ -228,10 +250,10 @@ Partial Public Class uc_TagContent
             ' minimum.
             Case 0
                 _WPF_Methods.CallAttentionTo(text_TagID, lbActions, lbTags, 1, 3000)
-                MsgBox("Tag ID cannot be empty.", MsgBoxStyle.Information, "Docmo")
+                MsgBox("Tag ID cannot be empty.", MsgBoxStyle.Information, "Evrinix")
             Case 1
                 _WPF_Methods.CallAttentionTo(text_TagID, lbActions, lbTags, 1, 3000)
-                MsgBox("Tag ID must be longer than 1 character.", MsgBoxStyle.Information, "Docmo")
+                MsgBox("Tag ID must be longer than 1 character.", MsgBoxStyle.Information, "Evrinix")
             Case Else
                 ' Formatting sections skip the selection check. For other tags, a selection
                 ' already inside a control exits silently, so content tags are never nested.
@@ -289,7 +311,7 @@ Partial Public Class uc_TagContent
         'Verify Selection Contains at least 1 other tag
         If Not App.Selection.Information(Word.WdInformation.wdInContentControl) Then
             Call _WPF_Methods.CallAttentionTo(Selection_Content_Border, Nothing, Nothing, 1, 11000)
-            MsgBox("Repeating Section Tags must be placed around at least one other Tag.", MsgBoxStyle.Information, "Docmo")
+            MsgBox("Repeating Section Tags must be placed around at least one other Tag.", MsgBoxStyle.Information, "Evrinix")
             Exit Sub
         End If
 
@@ -316,18 +338,18 @@ Partial Public Class uc_TagContent
         End If
 
         'Setup Repeating Section Tag
-        MyNewTag.Title = "Docmo Repeating Section"
-        ' The "Docmo" tag lets SelectContentControlsByTag find this control. UpdateListOfTags
+        MyNewTag.Title = "Evrinix Repeating Section"
+        ' The "Evrinix" tag lets SelectContentControlsByTag find this control. UpdateListOfTags
         ' still leaves repeating sections out of the list.
-        MyNewTag.Tag = "Docmo"
+        MyNewTag.Tag = "Evrinix"
         ' With item insert/delete turned off and the control locked, users cannot add items to the
         ' section or remove it. btnTagDelete_Click lifts both settings before deleting.
         MyNewTag.AllowInsertDeleteSection = False
-        MyNewTag.RepeatingSectionItemTitle = "Docmo Repeating Section Item"
+        MyNewTag.RepeatingSectionItemTitle = "Evrinix Repeating Section Item"
         MyNewTag.LockContentControl = True 'Prevent user from deleting repeating section
         ' Word expects a color as one packed integer with red in the low byte, then green, then
         ' blue. For example, R=10, G=20, B=30 gives 10 + 5120 + 1966080 = 1971210.
-        MyNewTag.Color = colorDocmo.R + (colorDocmo.G * 256) + (colorDocmo.B * 65536) 'Apply Docmo's custom color
+        MyNewTag.Color = colorEvrinix.R + (colorEvrinix.G * 256) + (colorEvrinix.B * 65536) 'Apply Evrinix's custom color
         ' The selection now lies inside a repeating section, so the button visibility must be
         ' recomputed.
         RefreshBindingProperties()
@@ -391,12 +413,12 @@ Partial Public Class uc_TagContent
 
         'Rename
         If App.Selection.ParentContentControl IsNot Nothing Then
-            ' Reapplying the "Docmo" tag keeps a renamed control in the list. The placeholder text
+            ' Reapplying the "Evrinix" tag keeps a renamed control in the list. The placeholder text
             ' is updated so an empty control shows the new ID.
             App.Selection.ParentContentControl.Title = text_TagID.Text
 
-            'Refresh Docmo Formatting 
-            App.Selection.ParentContentControl.Tag = "Docmo"
+            'Refresh Evrinix Formatting 
+            App.Selection.ParentContentControl.Tag = "Evrinix"
             App.Selection.ParentContentControl.SetPlaceholderText(, , text_TagID.Text)
             Call ApplyPlaceholderFormatting(App)
 
@@ -446,7 +468,7 @@ Partial Public Class uc_TagContent
         ' declines conversion, the list is still built.
         Const LowestCompatibleMode As Integer = Word.WdCompatibilityMode.wdWord2013
         If App.ActiveDocument.CompatibilityMode >= LowestCompatibleMode Then Exit Sub
-        Dim MyResult As MsgBoxResult = MsgBox("""" & App.ActiveDocument.Name & """ is using an old file format and cannot function correctly with Docmo." & Chr(13) & Chr(13) & "Convert to today's format?", MsgBoxStyle.Question Or MsgBoxStyle.YesNo, "Legacy Format")
+        Dim MyResult As MsgBoxResult = MsgBox("""" & App.ActiveDocument.Name & """ is using an old file format and cannot function correctly with Evrinix." & Chr(13) & Chr(13) & "Convert to today's format?", MsgBoxStyle.Question Or MsgBoxStyle.YesNo, "Legacy Format")
         If MyResult = MsgBoxResult.Yes Then App.ActiveDocument.Convert()
     End Sub
 
