@@ -133,7 +133,7 @@ Namespace Microsoft.Office.Tools.Ribbon
         Public Event Click(sender As Object, e As RibbonControlEventArgs)
 
         Friend Sub OnClick()
-            RaiseEvent Click(Me, New RibbonControlEventArgs With {.Control = Me})
+            RaiseEvent Click(Me, New RibbonControlEventArgs)
         End Sub
     End Class
 
@@ -143,7 +143,6 @@ Namespace Microsoft.Office.Tools.Ribbon
 
     Public Class RibbonControlEventArgs
         Inherits EventArgs
-        Public Control As RibbonControl
     End Class
 
 End Namespace
@@ -173,14 +172,13 @@ Namespace Microsoft.Office.Tools.Word
         ''' <summary>Raised when the document's selection moves.</summary>
         Public Event SelectionChange(sender As Object, e As SelectionEventArgs)
 
-        Friend Sub OnSelectionChange(Selection As Interop.Word.Selection)
-            RaiseEvent SelectionChange(Me, New SelectionEventArgs With {.Selection = Selection})
+        Friend Sub OnSelectionChange()
+            RaiseEvent SelectionChange(Me, New SelectionEventArgs)
         End Sub
     End Class
 
     Public Class SelectionEventArgs
         Inherits EventArgs
-        Public Selection As Interop.Word.Selection
     End Class
 
 End Namespace

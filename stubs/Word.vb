@@ -360,7 +360,7 @@ Namespace Microsoft.Office.Interop.Word
             Story = Target.Story
             Start = Target.Start
             [End] = Target.End
-            Story.Document.Vsto?.OnSelectionChange(Me)
+            Story.Document.Vsto?.OnSelectionChange()
         End Sub
     End Class
 
