@@ -49,6 +49,8 @@ Partial Public Class uc_TagContent
 
 
     Private Property App As Word.Application
+    ' The document whose SelectionChange the pane handles, so that Retarget can unsubscribe from it.
+    Private TargetDocument As Microsoft.Office.Tools.Word.Document
 
     Private ReadOnly Property IsDocumentLoaded As Boolean
 
@@ -132,7 +134,8 @@ Partial Public Class uc_TagContent
         App = Globals.ThisAddIn.Application
 
         'Apply Events
-        AddHandler Globals.Factory.GetVstoObject(Globals.ThisAddIn.Application.ActiveDocument).SelectionChange, AddressOf DocumentSelectionChanged
+        TargetDocument = Globals.Factory.GetVstoObject(Globals.ThisAddIn.Application.ActiveDocument)
+        AddHandler TargetDocument.SelectionChange, AddressOf DocumentSelectionChanged
 
         'UserControl Updates
         CurateRegisteredActions()
@@ -309,7 +312,7 @@ Partial Public Class uc_TagContent
         If IsNothing(App) OrElse IsNothing(App.ActiveDocument) Then Exit Sub
 
         'Verify Selection Contains at least 1 other tag
-        If Not App.Selection.Information(Word.WdInformation.wdInContentControl) Then
+        If App.Selection.ContentControls.Count = 0 Then
             Call _WPF_Methods.CallAttentionTo(Selection_Content_Border, Nothing, Nothing, 1, 11000)
             MsgBox("Repeating Section Tags must be placed around at least one other Tag.", MsgBoxStyle.Information, "Evrinix")
             Exit Sub
@@ -382,8 +385,8 @@ Partial Public Class uc_TagContent
                     'Give the user the opportunity to tag the next verbatim instance (until the user says yes or no).
                     MyRange.Select()
                     App.Activate()
-                    If UserDecision = MessageBoxResult.None Then _
-                        UserDecision = MsgBox("Tag other occurrences of " & SummaryTextTerm & " in this document?", MsgBoxStyle.YesNo + MsgBoxStyle.Question, "Tag Other Occurrences?")
+                    If UserDecision = MessageBoxResult.None AndAlso
+                        MsgBox("Tag other occurrences of " & SummaryTextTerm & " in this document?", MsgBoxStyle.YesNo + MsgBoxStyle.Question, "Tag Other Occurrences?") = MsgBoxResult.No Then Exit For
                     UserDecision = MsgBox("Tag this occurrence?", MsgBoxStyle.YesNoCancel + MsgBoxStyle.Question, "Tag?")
                     If UserDecision = MessageBoxResult.Yes Then
                         ' The Nothing sender makes this a content tag, never a formatting section,
@@ -510,9 +513,9 @@ Partial Public Class uc_TagContent
     End Sub
     Private Sub btn_Retarget_Click(sender As Object, e As RoutedEventArgs) Handles btn_Retarget.Click
         Try
-            ' The old subscription is removed first, so the same document does not end up with two
-            ' handlers. A failure here, such as when no document is open, is ignored.
-            RemoveHandler Globals.Factory.GetVstoObject(Globals.ThisAddIn.Application.ActiveDocument).SelectionChange, AddressOf DocumentSelectionChanged
+            ' The subscription on the document targeted so far is removed first, so it no longer
+            ' updates the pane. A failure here, such as when none was targeted, is ignored.
+            RemoveHandler TargetDocument.SelectionChange, AddressOf DocumentSelectionChanged
         Catch ex As Exception
             'Do nothing
         End Try

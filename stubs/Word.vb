@@ -317,10 +317,10 @@ Namespace Microsoft.Office.Interop.Word
             End Get
         End Property
 
-        ''' <summary>wdInContentControl: whether the range lies in or overlaps a control.</summary>
+        ''' <summary>wdInContentControl: whether the range lies in a control.</summary>
         Public Function Information(Type As WdInformation) As Object
             If Type = WdInformation.wdActiveEndPageNumber Then Return Story.Text.Take([End]).Count(Function(C) C = ChrW(12)) + 1
-            Return Story.Controls.Any(Function(C) (C.Start <= Start AndAlso [End] <= C.End) OrElse (C.Start < [End] AndAlso Start < C.End))
+            Return Story.Controls.Any(Function(C) C.Start <= Start AndAlso [End] <= C.End)
         End Function
 
         Public Sub [Select]()
