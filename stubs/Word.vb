@@ -320,7 +320,7 @@ Namespace Microsoft.Office.Interop.Word
         ''' <summary>wdInContentControl: whether the range lies in a control.</summary>
         Public Function Information(Type As WdInformation) As Object
             If Type = WdInformation.wdActiveEndPageNumber Then Return Story.Text.Take([End]).Count(Function(C) C = ChrW(12)) + 1
-            Return Story.Controls.Any(Function(C) C.Start <= Start AndAlso [End] <= C.End)
+            Return ParentContentControl IsNot Nothing
         End Function
 
         Public Sub [Select]()
