@@ -11,8 +11,7 @@ Public Class rbn_Main
 
         ' Visibility is set about 500 ms after Load, on a continuation rather than inside the Load
         ' handler; Nothing is passed because the method never reads Doc.
-        Dim t As Task = Task.Delay(500)
-        t.ContinueWith(Sub(a0 As Task) SetGroupVisibilities(Nothing))
+        Task.Delay(500).ContinueWith(Sub(t) SetGroupVisibilities(Nothing))
 
     End Sub
 
