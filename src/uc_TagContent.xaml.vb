@@ -29,7 +29,7 @@ Partial Public Class uc_TagContent
             Return Me.ActualWidth / 2
         End Get
     End Property
-    Private Sub uc_FileManagement_SizeChanged(sender As Object, e As SizeChangedEventArgs) Handles Me.SizeChanged
+    Private Sub uc_TagContent_SizeChanged(sender As Object, e As SizeChangedEventArgs) Handles Me.SizeChanged
         'Specify PropertyNames for changes needed to UI (UI's layout updated as the Window is resized)
         RaiseEvent PropertyChanged(Me, New System.ComponentModel.PropertyChangedEventArgs("Half_ActualWidth"))
         RaiseEvent PropertyChanged(Me, New System.ComponentModel.PropertyChangedEventArgs("Half_ActualHeight"))
