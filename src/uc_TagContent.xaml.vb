@@ -471,7 +471,7 @@ Partial Public Class uc_TagContent
         ' declines conversion, the list is still built.
         Const LowestCompatibleMode As Integer = Word.WdCompatibilityMode.wdWord2013
         If App.ActiveDocument.CompatibilityMode >= LowestCompatibleMode Then Exit Sub
-        Dim MyResult As MsgBoxResult = MsgBox("""" & App.ActiveDocument.Name & """ is using an old file format and cannot function correctly with Evrinix." & Chr(13) & Chr(13) & "Convert to today's format?", MsgBoxStyle.Question Or MsgBoxStyle.YesNo, "Legacy Format")
+        Dim MyResult As MsgBoxResult = MsgBox("""" & App.ActiveDocument.Name & """ is using an old file format and cannot function correctly with Evrinix." & vbCr & vbCr & "Convert to today's format?", MsgBoxStyle.Question Or MsgBoxStyle.YesNo, "Legacy Format")
         If MyResult = MsgBoxResult.Yes Then App.ActiveDocument.Convert()
     End Sub
 
